@@ -29,11 +29,13 @@ Partial Class Feed_News_AddGroup
     Public Sub ShowSection()
         Dim lstResult As New List(Of ClsBackOffice.News_SectionData)
         lstResult = ClsBackOffice.ManageBackOffice.News_ListSection(objDB, objCnn, -1)
-        ' An empty list leaves the grid as it was, so after the last group is deleted the old rows
-        ' stay on screen.
+        ' An empty list shows the "No Data." row in place of the old rows.
         If lstResult.Count > 0 Then
             gvResult.DataSource = lstResult
             gvResult.DataBind()
+        Else
+            lstResult.Add(New ClsBackOffice.News_SectionData)
+            ShowNoResultFound(lstResult, gvResult)
         End If
     End Sub
     Private Sub ShowNoResultFound(ByVal source As List(Of ClsBackOffice.News_SectionData), ByVal gv As GridView)
