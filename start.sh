@@ -6,7 +6,7 @@ cd "$(dirname "$0")"
 mysqladmin ping >/dev/null 2>&1 || service mariadb start
 mysql < schema.sql
 dotnet build src/App.vbproj
-run=/tmp/newsgroup-site; mkdir -p $run
+run=$PWD/obj/site; mkdir -p $run
 pkill -f fastcgi-mono-server4 && sleep 2 || true
 [ -f $run/nginx.pid ] && nginx -c $run/nginx.conf -s stop || true
 nohup fastcgi-mono-server4 /applications=/:$PWD/src /socket=tcp:127.0.0.1:9000 >$run/fastcgi.log 2>&1 &
