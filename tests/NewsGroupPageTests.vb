@@ -110,6 +110,10 @@ Public Class NewsGroupPageTests
         Assert.Equal("5", Sql("SELECT GROUP_CONCAT(SectionID) FROM NewsSection"))
         Assert.DoesNotContain("Promotions", Html)
         Assert.Contains("<td>Staff</td>", Html)
+        Post("feed/News_AddGroup.aspx", "__EVENTTARGET", "gvResult$ctl02$lnkDeleted")
+        Assert.Equal("", Sql("SELECT GROUP_CONCAT(SectionID) FROM NewsSection"))
+        Assert.DoesNotContain("<td>Staff</td>", Html)
+        Assert.Contains("No Data.", Html)
     End Sub
 
     <Fact>
