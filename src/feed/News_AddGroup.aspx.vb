@@ -27,8 +27,7 @@ Partial Class Feed_News_AddGroup
         objCnn.Close()
     End Sub
     Public Sub ShowSection()
-        Dim lstResult As New List(Of ClsBackOffice.News_SectionData)
-        lstResult = ClsBackOffice.ManageBackOffice.News_ListSection(objDB, objCnn, -1)
+        Dim lstResult As List(Of ClsBackOffice.News_SectionData) = ClsBackOffice.ManageBackOffice.News_ListSection(objDB, objCnn, -1)
         ' An empty list shows the "No Data." row in place of the old rows.
         If lstResult.Count > 0 Then
             gvResult.DataSource = lstResult
@@ -66,7 +65,7 @@ Partial Class Feed_News_AddGroup
     Protected Sub gvResult_RowCommand(ByVal sender As Object, ByVal e As GridViewCommandEventArgs) Handles gvResult.RowCommand
         ' Converts the row position back to the group ID through DataKeys, so DataKeys must follow
         ' the same row order as the bound list.
-        Dim GroupID As Integer = CInt(gvResult.DataKeys(Integer.Parse(e.CommandArgument.ToString())).Value.ToString())
+        Dim GroupID As Integer = CInt(gvResult.DataKeys(Integer.Parse(e.CommandArgument.ToString())).Value)
         ' The ID is kept in the hidden field so a later Update postback knows which group to
         ' change.
         Hidden1.Value = GroupID
